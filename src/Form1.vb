@@ -1513,24 +1513,30 @@ Public Class Form1
         ' Sets TLS 1.2 for the whole process, so it applies to every later request as well.
         System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
         Dim json As Object
-        Using client = New System.Net.Http.HttpClient()
-            Dim values As List(Of KeyValuePair(Of String, String)) = New List(Of KeyValuePair(Of String, String))
-            values.Add(New KeyValuePair(Of String, String)("grant_type", "client_credentials"))
-            values.Add(New KeyValuePair(Of String, String)("client_id", sClientID))
-            values.Add(New KeyValuePair(Of String, String)("client_secret", sClientSecret))
+        Try
+            Using client = New System.Net.Http.HttpClient()
+                Dim values As List(Of KeyValuePair(Of String, String)) = New List(Of KeyValuePair(Of String, String))
+                values.Add(New KeyValuePair(Of String, String)("grant_type", "client_credentials"))
+                values.Add(New KeyValuePair(Of String, String)("client_id", sClientID))
+                values.Add(New KeyValuePair(Of String, String)("client_secret", sClientSecret))
 
-            Dim req As System.Net.Http.HttpContent = New System.Net.Http.FormUrlEncodedContent(values)
-            req.Headers.ContentType = New System.Net.Http.Headers.MediaTypeHeaderValue("application/x-www-form-urlencoded")
-            ' Blocks the UI thread until the token endpoint answers; the form post uses grant_type
-            ' client_credentials.
-            Dim resp As System.Net.Http.HttpResponseMessage = client.PostAsync(sAuthURL, req).Result
-            json = resp.Content.ReadAsStringAsync().Result
+                Dim req As System.Net.Http.HttpContent = New System.Net.Http.FormUrlEncodedContent(values)
+                req.Headers.ContentType = New System.Net.Http.Headers.MediaTypeHeaderValue("application/x-www-form-urlencoded")
+                ' Blocks the UI thread until the token endpoint answers; the form post uses grant_type
+                ' client_credentials.
+                Dim resp As System.Net.Http.HttpResponseMessage = client.PostAsync(sAuthURL, req).Result
+                json = resp.Content.ReadAsStringAsync().Result
 
-            Dim obj = Newtonsoft.Json.JsonConvert.DeserializeObject(json)
-            ' The response must be a JSON object with access_token. The token lives only in
-            ' txtToken, which myAUTH2WebRequest reads on every call.
-            txtToken.Text = obj("access_token").ToString
-        End Using
+                Dim obj = Newtonsoft.Json.JsonConvert.DeserializeObject(json)
+                ' The response must be a JSON object with access_token. The token lives only in
+                ' txtToken, which myAUTH2WebRequest reads on every call.
+                txtToken.Text = obj("access_token").ToString
+            End Using
+        Catch ex As Exception
+            ' A refused or unreachable token request leaves the old age, so Timer2 asks again.
+            lblStatus.Text = "token request failed:" & ex.Message
+            Return False
+        End Try
         Return True
 
 
