@@ -78,3 +78,58 @@ Public Module TestSupport
     End Function
 
 End Module
+
+''' <summary>
+''' The feed stand-in of stubs/FeedServer, started on a free loopback port with stubs/data, and
+''' a form pointed at it the way the README walk-through fills the fields.
+''' </summary>
+Public Class FeedStandIn
+    Implements IDisposable
+
+    Private ReadOnly _server As Process
+    Public ReadOnly Url As String
+
+    Public Sub New()
+        Dim oFree As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        oFree.Start()
+        Dim iPort As Integer = CType(oFree.LocalEndpoint, Net.IPEndPoint).Port
+        oFree.Stop()
+        Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until Directory.Exists(Path.Combine(sDir, "stubs"))
+            sDir = Path.GetDirectoryName(sDir.TrimEnd(Path.DirectorySeparatorChar))
+        Loop
+        Dim oInfo As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FeedServer.exe") & """ " & iPort & " """ & Path.Combine(sDir, "stubs", "data") & """")
+        oInfo.UseShellExecute = False
+        oInfo.RedirectStandardOutput = True
+        _server = Process.Start(oInfo)
+        _server.StandardOutput.ReadLine() ' it says where it listens once it does
+        Url = "http://127.0.0.1:" & iPort & "/"
+    End Sub
+
+    ''' <summary>
+    ''' A started Form1 with the stand-in's URLs, client, tournament 100, course 4, round 1 and a
+    ''' new FastMap folder.
+    ''' </summary>
+    Public Function StartPointedForm() As Form1
+        NewAppData()
+        Dim f As Form1 = StartForm()
+        f.txtTokenURL.Text = Url & "token"
+        f.txtSynd.Text = Url & "details?"
+        f.txtPinFeed.Text = Url & "locations?"
+        f.txtShots.Text = Url & "shots?"
+        f.txtClient.Text = "walkthrough"
+        f.txtSecret.Text = "s3cret"
+        f.txtTourID.Text = "100"
+        f.txtCourseID.Text = "4"
+        f.txtFastMap.Text = Path.Combine(Environment.GetEnvironmentVariable("XDG_CONFIG_HOME"), "FastMap")
+        Directory.CreateDirectory(f.txtFastMap.Text)
+        WhileClosingMessages(Sub() f.txtRound.Text = "1")
+        Return f
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _server.Kill()
+        _server.WaitForExit()
+    End Sub
+
+End Class
