@@ -744,7 +744,7 @@ Public Class Form1
             'handle when shotfeedjson is like this:
             'This is invalid Json
             '{"timestamp":"2021-02-05 13:52:08","shotdetails":}
-            jsonAsText = jsonAsText.Replace("""shots"":}", """shots"":[]}")
+            jsonAsText = jsonAsText.Replace("""shotdetails"":}", """shotdetails"":[]}")
 
 
             Try
