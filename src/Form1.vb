@@ -89,39 +89,41 @@ Public Class Form1
         lblStatus.Text = "Reading Synd XML For Locations"
         lblStatus.Refresh()
         Dim iCount As Integer = 0
-        ' Each array element must carry round_number and courses.
+        ' Each tournament carries rounds, and each round its round_number and courses.
         For Each tourney As JObject In tourneys
-            Dim sRound As String = tourney("round_number").ToString()
-            Dim courses As JArray = tourney("courses")
-            For Each course As JObject In courses
-                Dim sCourseName As String = course("course_name").ToString()
-                Dim sCourseNum As String = course("course_number").ToString()
-                Dim holes As JArray = course("holes")
+            For Each round As JObject In tourney("rounds")
+                Dim sRound As String = round("round_number").ToString()
+                Dim courses As JArray = round("courses")
+                For Each course As JObject In courses
+                    Dim sCourseName As String = course("course_name").ToString()
+                    Dim sCourseNum As String = course("course_number").ToString()
+                    Dim holes As JArray = course("holes")
 
-                For Each jsonhole As JObject In holes
+                    For Each jsonhole As JObject In holes
 
-                    Dim sHole As String = jsonhole("hole_number").ToString()
-                    Dim TeeX As String = jsonhole("tee_x").ToString()
-                    Dim TeeY As String = jsonhole("tee_y").ToString()
-                    Dim TeeZ As String = jsonhole("tee_z").ToString()
-                    Dim PinX As String = jsonhole("pin_x").ToString()
-                    Dim PinY As String = jsonhole("pin_y").ToString()
-                    Dim PinZ As String = jsonhole("pin_z").ToString()
-                    Dim sTee As String = sHole & "," & TeeX & "," & TeeY & "," & TeeZ
-                    Dim sPin As String = sHole & "," & PinX & "," & PinY & "," & PinZ
-                    Console.WriteLine(sHole)
-                    ' Every hole of every round and course is read, but only the requested round
-                    ' and course number are written. The comparison is on strings, so "1" and "01"
-                    ' differ.
-                    If sRound = sRequiredRound And sCourseNum = sRequiredCourse Then
-                        oCSVTees = oCSVTees & sTee & Environment.NewLine
-                        oCSVPins = oCSVPins & sPin & Environment.NewLine
-                        iCount = iCount + 1
-                    End If
+                        Dim sHole As String = jsonhole("hole_number").ToString()
+                        Dim TeeX As String = jsonhole("tee_x").ToString()
+                        Dim TeeY As String = jsonhole("tee_y").ToString()
+                        Dim TeeZ As String = jsonhole("tee_z").ToString()
+                        Dim PinX As String = jsonhole("pin_x").ToString()
+                        Dim PinY As String = jsonhole("pin_y").ToString()
+                        Dim PinZ As String = jsonhole("pin_z").ToString()
+                        Dim sTee As String = sHole & "," & TeeX & "," & TeeY & "," & TeeZ
+                        Dim sPin As String = sHole & "," & PinX & "," & PinY & "," & PinZ
+                        Console.WriteLine(sHole)
+                        ' Every hole of every round and course is read, but only the requested round
+                        ' and course number are written. The comparison is on strings, so "1" and "01"
+                        ' differ.
+                        If sRound = sRequiredRound And sCourseNum = sRequiredCourse Then
+                            oCSVTees = oCSVTees & sTee & Environment.NewLine
+                            oCSVPins = oCSVPins & sPin & Environment.NewLine
+                            iCount = iCount + 1
+                        End If
 
+                    Next
                 Next
-            Next
 
+            Next
         Next
         ' With no matching hole nothing is written, so a CSV left from an earlier run stays in
         ' place; notepad opens each new file for checking.
@@ -464,9 +466,8 @@ Public Class Form1
                         Dim spid As String = mkPlayerID(pjObj("PID").ToString())
                         Dim sfName As String = pjObj("FName").ToString()
                         Dim slName As String = pjObj("LName").ToString()
-                        ' FName must be at least one character long, or Substring throws. Its
-                        ' first letter is joined to LName with no space.
-                        Dim sShortName As String = sfName.Substring(0, 1) + slName
+                        ' The first letter of FName, if any, is joined to LName with no space.
+                        Dim sShortName As String = Strings.Left(sfName, 1) + slName
 
                         ' The column order ID, family, given, short name is read by position in
                         ' LoadPlayerList and FindPlayername.

@@ -61,6 +61,10 @@ Public Class FeedTests
         Click(f.LinkLabel3)
         Assert.Equal(String.Join(Environment.NewLine, "Pairings#,Player1,Player2,Player3",
             "101,20487,23321,21900", "102,22315,32000,24100", "103,25010,26020", ""), FastMapFile(f, "pairings1.csv"))
+
+        WhileClosingMessages(Sub() f.txtRound.Text = "2")
+        Click(f.LinkLabel2)
+        Assert.Contains("27030,Ito,,Ito" & Environment.NewLine, FastMapFile(f, "players2.csv"))
         f.Close()
     End Sub
 

@@ -5,7 +5,7 @@
 ' them for the query that Form1 builds.
 '   POST /token       grant_type=client_credentials, client_id, client_secret -> {"access_token":...}
 '   GET  /details?    T_ID                      -> rounds, segments, groups, players
-'   GET  /locations?  T_ID, R_ID                -> that round's courses and holes
+'   GET  /locations?  T_ID, R_ID                -> the tournament, with that round's courses and holes
 '   GET  /shots?      T_ID, R_ID, C_ID [, PIT]  -> that round's and course's shots
 ' The feeds answer 401 without "Authorization: Bearer <a token issued here>".
 Imports System.Globalization
@@ -64,7 +64,7 @@ Module FeedServer
             Case "details"
                 Send(ctx, 200, Details(ReadCsv(Path.Combine(sFolder, "groups.csv"))).ToString())
             Case "locations"
-                Send(ctx, 200, Locations(ReadCsv(Path.Combine(sFolder, "locations.csv")), query("R_ID")).ToString())
+                Send(ctx, 200, Locations(ReadCsv(Path.Combine(sFolder, "locations.csv")), query("T_ID"), query("R_ID")).ToString())
             Case "shots"
                 Send(ctx, 200, Shots(ReadCsv(Path.Combine(sFolder, "shots.csv")), query("T_ID"), query("R_ID"), query("C_ID"), query("PIT")))
             Case Else
@@ -123,7 +123,7 @@ Module FeedServer
         Return result
     End Function
 
-    Private Function Locations(ByVal rows As List(Of Dictionary(Of String, String)), ByVal sRound As String) As JArray
+    Private Function Locations(ByVal rows As List(Of Dictionary(Of String, String)), ByVal sTourID As String, ByVal sRound As String) As JArray
         Dim result As New JArray()
         Dim inRound = rows.Where(Function(r) r("round_number") = sRound).ToList()
         If inRound.Count = 0 Then Return result
@@ -132,7 +132,8 @@ Module FeedServer
             courses.Add(New JObject(New JProperty("course_name", course.First()("course_name")), New JProperty("course_number", course.Key),
                 New JProperty("holes", New JArray(course.Select(Function(r) Pick(r, "hole_number", "tee_x", "tee_y", "tee_z", "pin_x", "pin_y", "pin_z"))))))
         Next
-        result.Add(New JObject(New JProperty("round_number", sRound), New JProperty("courses", courses)))
+        Dim rounds As New JArray(New JObject(New JProperty("round_number", sRound), New JProperty("courses", courses)))
+        result.Add(New JObject(New JProperty("tournament_id", sTourID), New JProperty("rounds", rounds)))
         Return result
     End Function
 
