@@ -8,7 +8,7 @@ Imports Newtonsoft
 
 ''' <summary>
 ''' Main window. Fetches feeds into the temp folder, turns them into CSV files in the FastMap
-''' folder, and keeps gridRaw as the running list of shots. The selected rows of gridRaw are what
+''' folder, and keeps gridRAW as the running list of shots. The selected rows of gridRAW are what
 ''' the shot CSV contains.
 ''' </summary>
 Public Class Form1
@@ -644,7 +644,7 @@ Public Class Form1
     End Function
 
     ''' <summary>
-    ''' Decides whether a feed shot is already in gridRaw for this player and hole. The same shot
+    ''' Decides whether a feed shot is already in gridRAW for this player and hole. The same shot
     ''' number at the same coordinates is not new. The same number at other coordinates is kept as a
     ''' separate shot: "9" is put in front of sShotSeq and iModShotSecs goes up by one. So shot "4"
     ''' becomes "94" with one extra second, or "994" with two if "94" is also taken. The caller
@@ -653,15 +653,15 @@ Public Class Form1
     Private Function isNewShot(ByVal sPlayerID As String, ByVal sHole As String, ByRef sShotSeq As String, ByVal sNewXYZ As String, ByRef iModShotSecs As Integer) As Boolean
         Dim bIsnew As Boolean = True
         Dim i As Integer = 0
-        Do While i < gridRaw.Rows.Count
-            Dim sThisPlayerID = gridRaw.Rows(i).Cells(0).Value.ToString   'playerID
+        Do While i < gridRAW.Rows.Count
+            Dim sThisPlayerID = gridRAW.Rows(i).Cells(0).Value.ToString   'playerID
             If sThisPlayerID = sPlayerID Then
-                Dim sLastHole As String = gridRaw.Rows(i).Cells(2).Value.ToString   'current hole
+                Dim sLastHole As String = gridRAW.Rows(i).Cells(2).Value.ToString   'current hole
                 If sLastHole = sHole Then
                     ' ReadShotLinkJSON puts the shot ID in cell 4; cell 3 holds the area code.
-                    Dim sLastShot As String = gridRaw.Rows(i).Cells(4).Value.ToString   'VeryLatestShot
+                    Dim sLastShot As String = gridRAW.Rows(i).Cells(4).Value.ToString   'VeryLatestShot
                     If sLastShot = sShotSeq Then
-                        Dim sLastXYZ As String = gridRaw.Rows(i).Cells(7).Value.ToString   'XYZ
+                        Dim sLastXYZ As String = gridRAW.Rows(i).Cells(7).Value.ToString   'XYZ
                         ' Cell 7 holds the whole CSV line built in ReadShotLinkJSON, so the
                         ' coordinates are found by substring, not by equality.
                         If sLastXYZ.Contains(sNewXYZ) Then
@@ -701,12 +701,12 @@ Public Class Form1
     ''' </summary>
     Private Function RemoveOldHoleShots(ByVal sPlayerIDToRemove As String, ByVal sLatestHole As String)
         Dim i As Integer = 0
-        Do While i < gridRaw.Rows.Count
-            Dim sPlayerID = gridRaw.Rows(i).Cells(0).Value.ToString   'playerID
-            Dim sHole = gridRaw.Rows(i).Cells(2).Value.ToString   'current hole
+        Do While i < gridRAW.Rows.Count
+            Dim sPlayerID = gridRAW.Rows(i).Cells(0).Value.ToString   'playerID
+            Dim sHole = gridRAW.Rows(i).Cells(2).Value.ToString   'current hole
             If sPlayerID = sPlayerIDToRemove Then
                 If ToInt(sHole) < ToInt(sLatestHole) Then
-                    gridRaw.Rows.RemoveAt(i)
+                    gridRAW.Rows.RemoveAt(i)
                     ' RemoveAt shifts the next row into i, so step back before the increment.
                     i = i - 1
                 End If
@@ -866,7 +866,7 @@ Public Class Form1
                                                         ' comma-separated fields in all. Cell 7 keeps the
                                                         ' line so the file can be rebuilt from the grid.
                                                         Dim osCSV As String = sNewtime & "," & iRound & "," & sHoleNumber & "," & "" & "," & sPlayerID & "," & sLastName & "," & sFirstName & "," & sShotID & "," & sXYZ
-                                                        gridRaw.Rows.Add(New Object() {sPlayerID, sFirstName & " " & sLastName, sHoleNumber, sAreaCode, sShotID, sActor, sNewtime, osCSV})
+                                                        gridRAW.Rows.Add(New Object() {sPlayerID, sFirstName & " " & sLastName, sHoleNumber, sAreaCode, sShotID, sActor, sNewtime, osCSV})
 
                                                         ' This test runs whatever chkOnlyHolesOfInterest
                                                         ' says. With that box off, every shot enters the
@@ -875,7 +875,7 @@ Public Class Form1
                                                         ' and so reach the CSV.
                                                         If isShotOfInterest(sPlayerID, sHoleNumber) And isShotLongEnough(sDtpAfterShot) Then
                                                             iNewShotsOfInterest = iNewShotsOfInterest + 1
-                                                            gridRaw.Rows(gridRaw.Rows.Count - 1).Selected = True
+                                                            gridRAW.Rows(gridRAW.Rows.Count - 1).Selected = True
 
 
                                                         End If
@@ -913,8 +913,8 @@ Public Class Form1
         lblStatus.Refresh()
 
         ' Scroll to the last row once the grid holds more than ten.
-        If gridRaw.Rows.Count > 10 Then
-            gridRaw.FirstDisplayedScrollingRowIndex = gridRaw.Rows.Count - 1
+        If gridRAW.Rows.Count > 10 Then
+            gridRAW.FirstDisplayedScrollingRowIndex = gridRAW.Rows.Count - 1
         End If
 
         'save all selected to the CSV (used for real time)
@@ -924,10 +924,10 @@ Public Class Form1
             ' so a click in the grid that changes the selection changes what the next write
             ' contains.
             Dim osCSV As New StreamWriter(sCSV)
-            For i = 0 To gridRaw.Rows.Count - 1
-                If gridRaw.Rows(i).Selected Then
+            For i = 0 To gridRAW.Rows.Count - 1
+                If gridRAW.Rows(i).Selected Then
                     Dim sNewRow As String = ""
-                    sNewRow = gridRaw.Rows(i).Cells(7).Value.ToString
+                    sNewRow = gridRAW.Rows(i).Cells(7).Value.ToString
                     osCSV.WriteLine(sNewRow)
 
                 End If
@@ -946,14 +946,14 @@ Public Class Form1
     ''' the last sort column and direction. It does nothing if the grid was never sorted.
     ''' </summary>
     Private Sub ResortAndMaintainPosition()
-        If gridRaw.SortOrder = SortOrder.None Then
+        If gridRAW.SortOrder = SortOrder.None Then
             Return  'never been sorted
         End If
-        If gridRaw.SortedColumn Is Nothing Then
+        If gridRAW.SortedColumn Is Nothing Then
             Return
         End If
 
-        gridRaw.Sort(gridRaw.SortedColumn, If(gridRaw.SortOrder = SortOrder.Ascending, System.ComponentModel.ListSortDirection.Ascending, System.ComponentModel.ListSortDirection.Descending))
+        gridRAW.Sort(gridRAW.SortedColumn, If(gridRAW.SortOrder = SortOrder.Ascending, System.ComponentModel.ListSortDirection.Ascending, System.ComponentModel.ListSortDirection.Descending))
     End Sub
     ''' <summary>
     ''' No checked hole means every hole counts. The match is on exact text against the items "1" to
@@ -1590,17 +1590,17 @@ Public Class Form1
     ''' Selected rows are never changed here; only the rest are hidden or shown.
     ''' </summary>
     Private Sub HideShowUnselectedRows(ByVal bHideNonSelected As Boolean)
-        gridRaw.SuspendLayout()
+        gridRAW.SuspendLayout()
 
-        For i = 0 To gridRaw.Rows.Count - 1
-            If gridRaw.Rows(i).Selected Then
+        For i = 0 To gridRAW.Rows.Count - 1
+            If gridRAW.Rows(i).Selected Then
                 ' nothing
             Else
                 If bHideNonSelected Then
-                    gridRaw.Rows(i).Visible = False
+                    gridRAW.Rows(i).Visible = False
 
                 Else
-                    gridRaw.Rows(i).Visible = True
+                    gridRAW.Rows(i).Visible = True
 
 
                 End If
@@ -1609,7 +1609,7 @@ Public Class Form1
             End If
         Next
 
-        gridRaw.ResumeLayout(True)
+        gridRAW.ResumeLayout(True)
     End Sub
 
     Private Sub chkOnlyInterest_CheckedChanged(sender As Object, e As EventArgs) Handles chkOnlyHolesOfInterest.CheckedChanged
