@@ -972,7 +972,7 @@ Public Class Form1
     ''' Follow's FalseValue is an empty string, which cannot be converted to Boolean. The Catch
     ''' turns that, like any other unreadable value, into unchecked.
     ''' </summary>
-    Private Function GetRowChcked(ByVal g As DataGridView, ByVal i As Integer, ByVal c As Integer) As Boolean
+    Private Function GetRowChecked(ByVal g As DataGridView, ByVal i As Integer, ByVal c As Integer) As Boolean
         Dim b As Boolean = False
         Try
             'if checked
@@ -997,7 +997,7 @@ Public Class Form1
         'if it is a player of interest, then always show else ignore
         Dim bFoundPlayer As Boolean = False
         For i = 0 To gridPlayersOfInterest.Rows.Count - 1
-            Dim bChecked As Boolean = GetRowChcked(gridPlayersOfInterest, i, 0)   '"Follow"    ' is this player being followed?
+            Dim bChecked As Boolean = GetRowChecked(gridPlayersOfInterest, i, 0)   '"Follow"    ' is this player being followed?
             If bChecked = True Then    ' this is a player to follow
                 Dim sID As String = gridPlayersOfInterest.Rows(i).Cells(1).Value.ToString   'playerId
                 If sID = sPlayerId Then   ' this player is interesting
@@ -1448,8 +1448,8 @@ Public Class Form1
 
     End Sub
 
-    Private Function uuEncode(ByVal sPitVal As String) As String
-        uuEncode = System.Web.HttpUtility.UrlEncode(sPitVal)
+    Private Function urlEncode(ByVal sPitVal As String) As String
+        urlEncode = System.Web.HttpUtility.UrlEncode(sPitVal)
 
     End Function
     Private Function sGenPiT() As String
@@ -1466,7 +1466,7 @@ Public Class Form1
         sPiT = sPiT & "}"
         sPiT = sPiT & "}"
         ' The object goes into a query string, so it is URL-encoded as a whole.
-        Return uuEncode(sPiT)
+        Return urlEncode(sPiT)
 
     End Function
     Private Sub LinkLabel1_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
@@ -1623,7 +1623,7 @@ Public Class Form1
         ' The Follow column is toggled here by hand and stores Booleans; Form1_Load clears the
         ' designer's ReadOnly on it.
         If e.ColumnIndex = 0 Then
-            Dim bCurrent As Boolean = GetRowChcked(gridPlayersOfInterest, e.RowIndex, 0)
+            Dim bCurrent As Boolean = GetRowChecked(gridPlayersOfInterest, e.RowIndex, 0)
             If bCurrent Then
                 gridPlayersOfInterest.Rows(e.RowIndex).Cells(0).Value = False
             Else
