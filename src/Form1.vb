@@ -331,8 +331,8 @@ Public Class Form1
         XMLReader = New XmlTextReader(sXMLFile)
         XMLReader.XmlResolver = Nothing
         Dim sPlayerID As String = ""
-        Dim sGroupName As String = ""
-        Dim sGroupNumber As String = ""
+        Dim sLFName As String = ""
+        Dim sShortName As String = ""
         Dim iPlayers As Integer = 0
         Dim sRoundNum As String = ""
         Dim osCSV As String = "PlayerID,Family Name,Given Name,SHORT NAME" & Environment.NewLine
@@ -351,17 +351,17 @@ Public Class Form1
                     If XMLReader.Name = "Player" Then
                         isPlayer = True
                         sPlayerID = ""
-                        sGroupName = ""
-                        sGroupNumber = ""
+                        sLFName = ""
+                        sShortName = ""
                     End If
                     If XMLReader.HasAttributes Then
                         Do While XMLReader.MoveToNextAttribute()
                             If isPlayer = True Then
                                 If XMLReader.Name = "ShortName" Then
-                                    sGroupNumber = XMLReader.Value
+                                    sShortName = XMLReader.Value
                                 End If
                                 If XMLReader.Name = "LFName" Then
-                                    sGroupName = XMLReader.Value
+                                    sLFName = XMLReader.Value
                                 End If
                                 If XMLReader.Name = "TournamentPlayerID" Then '"PlayerID,Family Name,Given Name,SHORT NAME"
                                     sPlayerID = mkPlayerID(XMLReader.Value)
@@ -381,8 +381,8 @@ Public Class Form1
                             iPlayers = iPlayers + 1
                             ' The short name column is the family name in upper case; the
                             ' ShortName value read above is replaced here.
-                            sGroupNumber = getCSVField(0, sGroupName, ",").ToUpper  'just upper case surname
-                            osCSV = osCSV & sPlayerID & "," & getCSVField(0, sGroupName, ",") & "," & getCSVField(1, sGroupName, ",").Trim & "," & sGroupNumber & Environment.NewLine
+                            sShortName = getCSVField(0, sLFName, ",").ToUpper  'just upper case surname
+                            osCSV = osCSV & sPlayerID & "," & getCSVField(0, sLFName, ",") & "," & getCSVField(1, sLFName, ",").Trim & "," & sShortName & Environment.NewLine
                         End If
                     End If
             End Select
@@ -771,19 +771,19 @@ Public Class Form1
             Dim years As JArray = tourney("years")
             For Each year As JObject In years
 
-                Dim iYear As String = year("year").ToString
+                Dim sYear As String = year("year").ToString
                 Dim tournaments As JArray = year("tournaments")
                 For Each tournament As JObject In tournaments
-                    Dim iTournamentNum As String = tournament("TrnNbr").ToString
+                    Dim sTournamentNum As String = tournament("TrnNbr").ToString
 
                     Dim rounds As JArray = tournament("rounds")
 
                     For Each round As JObject In rounds
-                        Dim iRound As String = round("round").ToString
+                        Dim sRound As String = round("round").ToString
                         Dim Players As JArray = round("players")
                         ' Rounds other than sRequiredRound are skipped whole, players included, so
                         ' iPlayers counts only this round.
-                        If iRound = sRequiredRound Then
+                        If sRound = sRequiredRound Then
                             For Each player As JObject In Players
                                 Dim sPlayerID = mkPlayerID(player("PlrNbr").ToString)
                                 Dim sPlayerLastName = player("LstNam").ToString
@@ -793,14 +793,14 @@ Public Class Form1
                                     Dim sCourseID = course("CrsNum").ToString
                                     Dim holes As JArray = course("holes")
 
-                                    Dim isHoleNum As Integer = 0
+                                    Dim iLatestHole As Integer = 0
 
-                                    ' After this loop isHoleNum holds the number of the last hole
+                                    ' After this loop iLatestHole holds the number of the last hole
                                     ' in the array, not the highest. With chkOnlyLatestHole set,
                                     ' only shots on that hole are accepted.
                                     For Each hole As JObject In holes
                                         Dim sHoleNumber = hole("hole").ToString()
-                                        isHoleNum = ToInt(sHoleNumber)
+                                        iLatestHole = ToInt(sHoleNumber)
                                     Next
 
                                     For Each hole As JObject In holes
@@ -820,13 +820,13 @@ Public Class Form1
                                             Dim sInHole = shot("InHole").ToString
                                             If sInHole = "Y" Then sLocationTo = "In The Hole"
 
-                                            If iRound <> sRequiredRound Then bAcceptShot = False
+                                            If sRound <> sRequiredRound Then bAcceptShot = False
                                             If inIgnoredList(sLocationTo) Then bAcceptShot = False
                                             If chkOnlyHolesOfInterest.Checked Then
                                                 If Not isShotOfInterest(sPlayerID, sHoleNumber) Then bAcceptShot = False
                                             End If
                                             If chkOnlyLatestHole.Checked Then
-                                                If Not ToInt(sHoleNumber) = isHoleNum Then bAcceptShot = False
+                                                If Not ToInt(sHoleNumber) = iLatestHole Then bAcceptShot = False
                                             End If
 
                                             If bAcceptShot Then
@@ -865,7 +865,7 @@ Public Class Form1
                                                         ' name, shot ID, then X,Y,Z. That makes eleven
                                                         ' comma-separated fields in all. Cell 7 keeps the
                                                         ' line so the file can be rebuilt from the grid.
-                                                        Dim osCSV As String = sNewtime & "," & iRound & "," & sHoleNumber & "," & "" & "," & sPlayerID & "," & sLastName & "," & sFirstName & "," & sShotID & "," & sXYZ
+                                                        Dim osCSV As String = sNewtime & "," & sRound & "," & sHoleNumber & "," & "" & "," & sPlayerID & "," & sLastName & "," & sFirstName & "," & sShotID & "," & sXYZ
                                                         gridRAW.Rows.Add(New Object() {sPlayerID, sFirstName & " " & sLastName, sHoleNumber, sAreaCode, sShotID, sActor, sNewtime, osCSV})
 
                                                         ' This test runs whatever chkOnlyHolesOfInterest
@@ -890,7 +890,7 @@ Public Class Form1
                                     Next '(each hole)
                                 Next   ' each COURSE
 
-                                Console.WriteLine(iYear)
+                                Console.WriteLine(sYear)
                             Next ' each player
                         End If
 
