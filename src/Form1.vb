@@ -668,9 +668,8 @@ Public Class Form1
                             bIsnew = False
                             Return bIsnew
                         End If
-                        Dim sNewShotNum As String = "9" & sShotSeq
                         iModShotSecs = iModShotSecs + 1
-                        sShotSeq = sNewShotNum
+                        sShotSeq = "9" & sShotSeq
                         ' The renamed number may match a row that was already passed, so the scan
                         ' starts over; after the increment below, i is 0.
                         i = -1 ' start again
@@ -838,8 +837,6 @@ Public Class Form1
                                                     Dim iModShotSecs As Integer = 0
                                                     If isNewShot(sPlayerID, sHoleNumber, sShotSequence, sXYZ, iModShotSecs) Then
                                                         Dim sDtpAfterShot As String = SafeJsonGet(shot, "DtpAfterShot")
-                                                        Dim sShotID = sShotSequence
-                                                        Dim sActor = sLocationTo
                                                         ' A stamp of the form "yyyy-MM-dd HH:mm:ss.fff"
                                                         ' yields "HH:mm:ss". Anything shorter than 19
                                                         ' characters makes Substring throw.
@@ -865,8 +862,8 @@ Public Class Form1
                                                         ' name, shot ID, then X,Y,Z. That makes eleven
                                                         ' comma-separated fields in all. Cell 7 keeps the
                                                         ' line so the file can be rebuilt from the grid.
-                                                        Dim osCSV As String = sNewtime & "," & sRound & "," & sHoleNumber & "," & "" & "," & sPlayerID & "," & sLastName & "," & sFirstName & "," & sShotID & "," & sXYZ
-                                                        gridRAW.Rows.Add(New Object() {sPlayerID, sFirstName & " " & sLastName, sHoleNumber, sAreaCode, sShotID, sActor, sNewtime, osCSV})
+                                                        Dim osCSV As String = sNewtime & "," & sRound & "," & sHoleNumber & "," & "" & "," & sPlayerID & "," & sLastName & "," & sFirstName & "," & sShotSequence & "," & sXYZ
+                                                        gridRAW.Rows.Add(New Object() {sPlayerID, sFirstName & " " & sLastName, sHoleNumber, sAreaCode, sShotSequence, sLocationTo, sNewtime, osCSV})
 
                                                         ' This test runs whatever chkOnlyHolesOfInterest
                                                         ' says. With that box off, every shot enters the
@@ -926,9 +923,7 @@ Public Class Form1
             Dim osCSV As New StreamWriter(sCSV)
             For i = 0 To gridRAW.Rows.Count - 1
                 If gridRAW.Rows(i).Selected Then
-                    Dim sNewRow As String = ""
-                    sNewRow = gridRAW.Rows(i).Cells(7).Value.ToString
-                    osCSV.WriteLine(sNewRow)
+                    osCSV.WriteLine(gridRAW.Rows(i).Cells(7).Value.ToString)
 
                 End If
             Next
